@@ -1009,9 +1009,9 @@ Public Class Form1
 
                     writer2.WriteLine(aa + a + ac + b + ac + c)
                 Next
-                ' A face index above SBSPVertSiz/6 is skipped. For example, a size of 1200 bytes
-                ' allows indices up to 200.
-                Dim maxamount As Long = SBSPVertSiz(ig) / 6
+                ' A face index above the vertex count, SBSPVertSiz/12, is skipped. For example, a
+                ' size of 1200 bytes allows indices up to 100.
+                Dim maxamount As Long = SBSPVertSiz(ig) / 12
                 meshyzzzoff = SBSPIndiOff(ig)
                 meshyzzzsizey = SBSPIndiSiz(ig)
                 For xx As Long = meshyzzzoff To (meshyzzzoff + meshyzzzsizey) - 1 Step 6
