@@ -11,7 +11,7 @@ Public Module TestMap
     Const Bsp As Integer = &H480
     Const Marker As Integer = 1920168547
     Public Const CollisionStart As Integer = &H580
-    Public Const Size As Integer = &H900
+    Const Size As Integer = &H900
 
     ' Three collision vertices give an end 48 bytes on; the 12-byte steps up to and including
     ' it read five.
@@ -24,7 +24,7 @@ Public Module TestMap
     Public ReadOnly Triangles As Short()() = {
         New Short() {0, 1, 2, 0, 2, 3, 1, 1, 2, 0, 1, 4},
         New Short() {0, 1, 2, 2, 1, 0}}
-    Public ReadOnly MeshStart As Integer() = {&H800, &H880}
+    ReadOnly MeshStart As Integer() = {&H800, &H880}
     Public ReadOnly IndexBlock(1), VertexBlock(1) As Integer
 
     Function Build() As Byte()
