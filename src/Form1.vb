@@ -510,7 +510,7 @@ Public Class Form1
         If Not open.ShowDialog = DialogResult.Cancel Then
             ReDim bytearray(FileLen(open.FileName) - 1)
 
-            Dim reader As New BinaryReader(New FileStream(open.FileName, FileMode.Open, FileAccess.Read, FileShare.ReadWrite))
+            Using reader As New BinaryReader(New FileStream(open.FileName, FileMode.Open, FileAccess.Read, FileShare.ReadWrite))
             reader.BaseStream.Seek(0, SeekOrigin.Begin)
             '' set all the byte array = the stuff in the file
             bytearray = reader.ReadBytes(FileLen(open.FileName))
@@ -548,8 +548,8 @@ Public Class Form1
             tdata = Load4Hex(seco + 40) - rawtableoffset
             tstart = Load4Hex(seco + tdata + 60) - rawtableoffset
             tstart = tstart + seco
-            ' The end is the start plus count times 16 bytes. The loops over this range step 12
-            ' and include tend itself.
+            ' The end is the start plus count times 16 bytes. The loops over this range step 16,
+            ' one record per vertex with x, y and z first, and stop before tend.
             tend = tstart + (Load4Hex(seco + tdata + 56) * 16)  'vert count x 16 (float amounts = poitns)
 
             tstart2 = Load4Hex(seco + tdata + 52) - rawtableoffset
@@ -559,7 +559,7 @@ Public Class Form1
 
             ''''Draw verticies
             ListBox3.Items.Clear()
-            For timber As Long = tstart To tend Step 12
+            For timber As Long = tstart To tend - 1 Step 16
                 reader.BaseStream.Seek(timber + 0, SeekOrigin.Begin)
                 ListBox3.Items.Add("x = " & reader.ReadSingle)
                 reader.BaseStream.Seek(timber + 4, SeekOrigin.Begin)
@@ -630,6 +630,7 @@ Public Class Form1
             loady()
             reader.BaseStream.Close()
             reader.Close()
+            End Using
         End If
     End Sub
 #End Region
@@ -717,7 +718,8 @@ Public Class Form1
         ' ListBox3 being visible means collision mode. The edit buttons and this save branch on it
         ' instead of on a separate flag.
         If ListBox3.Visible = False Then
-            Dim writer As New BinaryWriter(New FileStream(open.FileName, FileMode.Open, FileAccess.Write, FileShare.ReadWrite))
+            If ListBox1.SelectedItem = "" Then Exit Sub
+            Using writer As New BinaryWriter(New FileStream(open.FileName, FileMode.Open, FileAccess.Write, FileShare.ReadWrite))
             Dim firstsbspmesh As Long
             Dim indexlook As Long
             Dim size As Long
@@ -746,17 +748,18 @@ Public Class Form1
 
             writer.BaseStream.Close()
             writer.Close()
+            End Using
         End If
 
         If ListBox3.Visible = True Then
-            Dim writer As New BinaryWriter(New FileStream(open.FileName, FileMode.Open, FileAccess.Write, FileShare.ReadWrite))
+            Using writer As New BinaryWriter(New FileStream(open.FileName, FileMode.Open, FileAccess.Write, FileShare.ReadWrite))
             Dim indexlook As Long
 
             indexlook = 0
 
             ' ListBox3 must still hold three items for every step of this range, as it was filled
             ' on load.
-            For Purple As Long = tstart To tend Step 12
+            For Purple As Long = tstart To tend - 1 Step 16
                 Dim q1, q2, q3 As Single
                 q1 = Strings.Right(ListBox3.Items(indexlook + 2), Len(ListBox3.Items(indexlook + 2).ToString) - 4)  ''get z value
                 writer.BaseStream.Seek(Purple + 8, SeekOrigin.Begin)
@@ -771,12 +774,13 @@ Public Class Form1
             Next
             writer.BaseStream.Close()
             writer.Close()
+            End Using
 
 
             ' Reloading shows the values as they were stored after the round trip through Single.
             Dim thereadcal2 As New BinaryReader(New FileStream(open.FileName, FileMode.Open, FileAccess.Read, FileShare.ReadWrite))
             ListBox3.Items.Clear()
-            For o = tstart To tend Step 12
+            For o = tstart To tend - 1 Step 16
                 thereadcal2.BaseStream.Seek(o + 0, SeekOrigin.Begin)
                 ListBox3.Items.Add("x = " & thereadcal2.ReadSingle)
                 thereadcal2.BaseStream.Seek(o + 4, SeekOrigin.Begin)
@@ -944,7 +948,7 @@ Public Class Form1
         If resp1 = MsgBoxResult.No Then
             Exit Sub
         End If
-        Dim writer As New BinaryWriter(New FileStream(open.FileName, FileMode.Open, FileAccess.Write, FileShare.ReadWrite))
+        Using writer As New BinaryWriter(New FileStream(open.FileName, FileMode.Open, FileAccess.Write, FileShare.ReadWrite))
         ' An empty or negative entry is replaced by 1 before being used as the height.
         If TextBox1.Text = "" Then TextBox1.Text = 1
         If TextBox1.Text < 0 Then TextBox1.Text = 1
@@ -965,13 +969,14 @@ Public Class Form1
         Next
         ' Collision vertices are flattened only when the Collision box is ticked.
         If CheckBox1.Checked = True Then
-            For iie = tstart To tend Step 12
+            For iie = tstart To tend - 1 Step 16
                 writer.BaseStream.Seek(iie + 8, SeekOrigin.Begin)
                 writer.Write(ZZ)
             Next
         End If
         writer.BaseStream.Close()
         writer.Close()
+        End Using
         MsgBox("Map Flattened.")
     End Sub
 
@@ -1041,6 +1046,7 @@ Public Class Form1
                 writer2.Close()
 
             Next
+            loaderwriter2.Close()
             MsgBox("Done", , "Done")
         End If
 
@@ -1060,7 +1066,7 @@ Public Class Form1
             ' Collision is exported as vertex lines only, into a single file.
             path = ef + ee + ".obj"
             Dim datshittywriter As New StreamWriter(path)
-            For xx As Long = tstart To tend Step 12
+            For xx As Long = tstart To tend - 1 Step 16
                 loaderwriter2.BaseStream.Seek(xx + 0, SeekOrigin.Begin)
                 Dim a, b, c As String
                 a = loaderwriter2.ReadSingle
@@ -1071,6 +1077,7 @@ Public Class Form1
                 datshittywriter.WriteLine(aa + a + ac + b + ac + c)
             Next
             datshittywriter.Close()
+            loaderwriter2.Close()
         End If
     End Sub
 
@@ -1130,7 +1137,7 @@ Public Class Form1
         If resp1 = MsgBoxResult.No Then
             Exit Sub
         End If
-        Dim writer As New BinaryWriter(New FileStream(open.FileName, FileMode.Open, FileAccess.Write, FileShare.ReadWrite))
+        Using writer As New BinaryWriter(New FileStream(open.FileName, FileMode.Open, FileAccess.Write, FileShare.ReadWrite))
         If TextBox1.Text = "" Then TextBox1.Text = 1
         If TextBox1.Text < 0 Then TextBox1.Text = 1
 
@@ -1152,7 +1159,7 @@ Public Class Form1
         Next
 
         ' Collision vertices are always zeroed here, whatever the checkbox says.
-        For iie = tstart To tend Step 12
+        For iie = tstart To tend - 1 Step 16
             writer.BaseStream.Seek(iie + 0, SeekOrigin.Begin)
             writer.Write(ZZ)
             writer.BaseStream.Seek(iie + 4, SeekOrigin.Begin)
@@ -1162,6 +1169,7 @@ Public Class Form1
         Next
         writer.BaseStream.Close()
         writer.Close()
+        End Using
         MsgBox("Bsp Removed.")
     End Sub
 

@@ -3,6 +3,9 @@ Public Class EditingTests
     Sub ModelEditsKeepTheirAxisAndAreSavedOverTheMesh()
         Using w As New Window
             w.OpenMap()
+            ' With no mesh selected, Save list writes nothing.
+            w.Click("SaveListToolStripMenuItem")
+            Assert.Equal(TestMap.Build(), File.ReadAllBytes(w.Map))
             w.List("ListBox1").SelectedIndex = 0
             Dim list = w.List("ListBox2"), box = w.Form.Controls("TextBox1")
             box.Text = "0.5" : w.Click("Button1")
@@ -28,16 +31,16 @@ Public Class EditingTests
             Assert.Contains("Collision offset = " & TestMap.CollisionStart, w.Form.Text)
             Dim list = w.List("ListBox3"), box = w.Form.Controls("TextBox1")
             box.Text = "0.5" : w.Click("Button1")
-            For Each i In {0, 4, 8, 9} : list.SetSelected(i, True) : Next
+            For Each i In {0, 4, 8, 6} : list.SetSelected(i, True) : Next
             box.Text = "7" : w.Click("Button2")
-            list.SetSelected(9, False)
+            list.SetSelected(6, False)
             box.Text = "2.50" : w.Click("Button4")
             box.Text = "-1" : w.Click("Button3")
             box.Text = "3" : w.Click("Button5")
             w.Click("SaveListToolStripMenuItem")
-            Dim expected = Enumerable.Repeat(0.5F, 15).ToArray()
-            expected(0) = -1 : expected(4) = 2.5 : expected(8) = 3 : expected(9) = 7
-            Assert.Equal(expected, w.Singles(TestMap.CollisionStart, 15))
+            Dim expected = Enumerable.Repeat(0.5F, 9).ToArray()
+            expected(0) = -1 : expected(4) = 2.5 : expected(8) = 3 : expected(6) = 7
+            Assert.Equal(TestMap.CollisionBlock(expected), w.Singles(TestMap.CollisionStart, 13))
             Assert.Equal({"x = -1", "y = 0.5", "z = 0.5", "x = 0.5", "y = 2.5"}, list.Items.Cast(Of String).Take(5))
 
             w.Click("ModelToolStripMenuItem")

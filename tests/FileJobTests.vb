@@ -15,14 +15,14 @@ Public Class FileJobTests
             w.Click("Button6", "Yes", "OK")
             Assert.Equal({6.5F, 6.5F, 6.5F, 6.5F}, Heights(w, TestMap.VertexBlock(0), 4))
             Assert.Equal({6.5F, 6.5F, 6.5F}, Heights(w, TestMap.VertexBlock(1), 3))
-            Assert.Equal(TestMap.Collision, w.Singles(TestMap.CollisionStart, 15))
+            Assert.Equal(TestMap.CollisionBlock(TestMap.Collision), w.Singles(TestMap.CollisionStart, 13))
 
             box.Text = "-2"
             DirectCast(w.Form.Controls("CheckBox1"), CheckBox).Checked = True
             w.Click("Button6", "Yes", "OK")
             Assert.Equal("1", box.Text)
             Assert.Equal({1.0F, 1.0F, 1.0F}, Heights(w, TestMap.VertexBlock(1), 3))
-            Assert.Equal({1.0F, 1.0F, 1.0F, 1.0F, 1.0F}, Heights(w, TestMap.CollisionStart, 5))
+            Assert.Equal(TestMap.CollisionBlock(TestMap.Collision.Select(Function(v, i) If(i Mod 3 = 2, 1.0F, v)).ToArray()), w.Singles(TestMap.CollisionStart, 13))
             Assert.Equal(-4.0F, w.Singles(TestMap.VertexBlock(1) + 16, 1)(0))
         End Using
     End Sub
@@ -35,7 +35,7 @@ Public Class FileJobTests
             For m = 0 To 1
                 Assert.All(w.Singles(TestMap.VertexBlock(m), TestMap.Vertices(m).Length), Sub(v) Assert.Equal(0.0F, v))
             Next
-            Assert.All(w.Singles(TestMap.CollisionStart, 15), Sub(v) Assert.Equal(0.0F, v))
+            Assert.Equal(TestMap.CollisionBlock(New Single(8) {}), w.Singles(TestMap.CollisionStart, 13))
         End Using
     End Sub
 
@@ -55,7 +55,7 @@ Public Class FileJobTests
             w.OpenMap()
             w.Click("VerticesToolStripMenuItem")
             w.Click("Button8", Path.Combine(w.Folder, "coll"))
-            Assert.Equal({"v 100.5 101.5 102.5", "v 103.5 104.5 105.5", "v 106.5 107.5 108.5", "v 109.5 110.5 111.5", "v 112.5 113.5 114.5"},
+            Assert.Equal({"v 100.5 101.5 102.5", "v 103.5 104.5 105.5", "v 106.5 107.5 108.5"},
                          File.ReadAllLines(Path.Combine(w.Folder, "coll.obj")))
         End Using
     End Sub

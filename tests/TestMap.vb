@@ -13,9 +13,9 @@ Public Module TestMap
     Public Const CollisionStart As Integer = &H580
     Const Size As Integer = &H900
 
-    ' Three collision vertices give an end 48 bytes on; the 12-byte steps up to and including
-    ' it read five.
-    Public ReadOnly Collision As Single() = {100.5, 101.5, 102.5, 103.5, 104.5, 105.5, 106.5, 107.5, 108.5, 109.5, 110.5, 111.5, 112.5, 113.5, 114.5}
+    ' Three collision vertices. Each is a 16-byte record, x, y, z and a word that the editor
+    ' leaves alone.
+    Public ReadOnly Collision As Single() = {100.5, 101.5, 102.5, 103.5, 104.5, 105.5, 106.5, 107.5, 108.5}
     Public ReadOnly Vertices As Single()() = {
         New Single() {1, 2, 3, 4, 5, 6, 7, 8, 9, 10, 11, 12},
         New Single() {-1.5, 2.5, 0.25, 3, -4, 5.5, 6, 7, 8}}
@@ -63,7 +63,7 @@ Public Module TestMap
                          Next
                      End Sub
         at = CollisionStart
-        Append(Collision)
+        Append(CollisionBlock(Collision))
         For m = 0 To 1
             at = MeshStart(m)
             Append({Marker, Marker, Marker})
@@ -77,5 +77,10 @@ Public Module TestMap
             Put(Bsp + &H140 + m * 176 + 44, at + 8 - MeshStart(m))
         Next
         Return bytes
+    End Function
+
+    ''' <summary>The collision records holding these x, y, z values, and the word after them.</summary>
+    Function CollisionBlock(values As Single()) As Single()
+        Return values.SelectMany(Function(v, i) If(i Mod 3 = 2, {v, -9.0F}, {v})).Concat({-9.0F}).ToArray()
     End Function
 End Module
