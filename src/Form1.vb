@@ -651,7 +651,7 @@ Public Class Form1
         If ListBox1.SelectedItem = "" Then Exit Sub
         ListBox2.Items.Clear()
 
-        Dim thereadcal2 As New BinaryReader(New FileStream(open.FileName, FileMode.Open, FileAccess.Read, FileShare.ReadWrite))
+        Dim reader As New BinaryReader(New FileStream(open.FileName, FileMode.Open, FileAccess.Read, FileShare.ReadWrite))
         Dim firstsbspmesh As Long
         Dim indexlook As Long
 
@@ -665,15 +665,15 @@ Public Class Form1
         ' Each 12-byte record gives three items in x, y, z order. The save handler depends on this
         ' triplet order.
         For o = firstsbspmesh To firstsbspmesh + size - 1 Step 12
-            thereadcal2.BaseStream.Seek(o + 0, SeekOrigin.Begin)
-            ListBox2.Items.Add("x = " & thereadcal2.ReadSingle)
-            thereadcal2.BaseStream.Seek(o + 4, SeekOrigin.Begin)
-            ListBox2.Items.Add("y = " & thereadcal2.ReadSingle)
-            thereadcal2.BaseStream.Seek(o + 8, SeekOrigin.Begin)
-            ListBox2.Items.Add("z = " & thereadcal2.ReadSingle)
+            reader.BaseStream.Seek(o + 0, SeekOrigin.Begin)
+            ListBox2.Items.Add("x = " & reader.ReadSingle)
+            reader.BaseStream.Seek(o + 4, SeekOrigin.Begin)
+            ListBox2.Items.Add("y = " & reader.ReadSingle)
+            reader.BaseStream.Seek(o + 8, SeekOrigin.Begin)
+            ListBox2.Items.Add("z = " & reader.ReadSingle)
         Next
-        thereadcal2.BaseStream.Close()
-        thereadcal2.Close()
+        reader.BaseStream.Close()
+        reader.Close()
     End Sub
 
     Private Sub DisplayIndiciesToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DisplayIndiciesToolStripMenuItem.Click
@@ -778,18 +778,18 @@ Public Class Form1
 
 
             ' Reloading shows the values as they were stored after the round trip through Single.
-            Dim thereadcal2 As New BinaryReader(New FileStream(open.FileName, FileMode.Open, FileAccess.Read, FileShare.ReadWrite))
+            Dim reader As New BinaryReader(New FileStream(open.FileName, FileMode.Open, FileAccess.Read, FileShare.ReadWrite))
             ListBox3.Items.Clear()
             For o = tstart To tend - 1 Step 16
-                thereadcal2.BaseStream.Seek(o + 0, SeekOrigin.Begin)
-                ListBox3.Items.Add("x = " & thereadcal2.ReadSingle)
-                thereadcal2.BaseStream.Seek(o + 4, SeekOrigin.Begin)
-                ListBox3.Items.Add("y = " & thereadcal2.ReadSingle)
-                thereadcal2.BaseStream.Seek(o + 8, SeekOrigin.Begin)
-                ListBox3.Items.Add("z = " & thereadcal2.ReadSingle)
+                reader.BaseStream.Seek(o + 0, SeekOrigin.Begin)
+                ListBox3.Items.Add("x = " & reader.ReadSingle)
+                reader.BaseStream.Seek(o + 4, SeekOrigin.Begin)
+                ListBox3.Items.Add("y = " & reader.ReadSingle)
+                reader.BaseStream.Seek(o + 8, SeekOrigin.Begin)
+                ListBox3.Items.Add("z = " & reader.ReadSingle)
             Next
-            thereadcal2.BaseStream.Close()
-            thereadcal2.Close()
+            reader.BaseStream.Close()
+            reader.Close()
         End If
 
     End Sub
@@ -987,7 +987,7 @@ Public Class Form1
         Dim ac As String = " "
         Dim ad As String = vbNewLine
         If Not savefile.ShowDialog = DialogResult.Cancel Then
-            Dim loaderwriter2 As New BinaryReader(New FileStream(open.FileName, FileMode.Open, FileAccess.Read, FileShare.ReadWrite))
+            Dim mapreader As New BinaryReader(New FileStream(open.FileName, FileMode.Open, FileAccess.Read, FileShare.ReadWrite))
             Dim ee, ef As String
             ee = Strings.Right(savefile.FileName, Len(savefile.FileName) - InStrRev(savefile.FileName, "\"))
             ef = Replace(savefile.FileName, ee, "")
@@ -1004,13 +1004,13 @@ Public Class Form1
 
                 ' Writes one "v x y z" line per 12-byte vertex record.
                 For xx As Long = meshyzzzoff To meshyzzzoff + meshyzzzsizey - 1 Step 12
-                    loaderwriter2.BaseStream.Seek(xx + 0, SeekOrigin.Begin)
+                    mapreader.BaseStream.Seek(xx + 0, SeekOrigin.Begin)
                     Dim a, b, c As String
-                    a = loaderwriter2.ReadSingle
-                    loaderwriter2.BaseStream.Seek(xx + 4, SeekOrigin.Begin)
-                    b = loaderwriter2.ReadSingle
-                    loaderwriter2.BaseStream.Seek(xx + 8, SeekOrigin.Begin)
-                    c = loaderwriter2.ReadSingle
+                    a = mapreader.ReadSingle
+                    mapreader.BaseStream.Seek(xx + 4, SeekOrigin.Begin)
+                    b = mapreader.ReadSingle
+                    mapreader.BaseStream.Seek(xx + 8, SeekOrigin.Begin)
+                    c = mapreader.ReadSingle
 
                     writer2.WriteLine(aa + a + ac + b + ac + c)
                 Next
@@ -1020,17 +1020,17 @@ Public Class Form1
                 meshyzzzoff = SBSPIndiOff(ig)
                 meshyzzzsizey = SBSPIndiSiz(ig)
                 For xx As Long = meshyzzzoff To (meshyzzzoff + meshyzzzsizey) - 1 Step 6
-                    loaderwriter2.BaseStream.Seek(xx + 0, SeekOrigin.Begin)
+                    mapreader.BaseStream.Seek(xx + 0, SeekOrigin.Begin)
                     Dim a, b, c As String
                     ' Triangles are three Int16 indices in 6 bytes. One is added because OBJ
                     ' indices start at 1.
-                    a = CStr(loaderwriter2.ReadInt16 + 1)
+                    a = CStr(mapreader.ReadInt16 + 1)
 
-                    loaderwriter2.BaseStream.Seek(xx + 2, SeekOrigin.Begin)
-                    b = CStr(loaderwriter2.ReadInt16 + 1)
+                    mapreader.BaseStream.Seek(xx + 2, SeekOrigin.Begin)
+                    b = CStr(mapreader.ReadInt16 + 1)
 
-                    loaderwriter2.BaseStream.Seek(xx + 4, SeekOrigin.Begin)
-                    c = CStr(loaderwriter2.ReadInt16 + 1)
+                    mapreader.BaseStream.Seek(xx + 4, SeekOrigin.Begin)
+                    c = CStr(mapreader.ReadInt16 + 1)
 
                     ' Triangles with any two equal corners are not written.
                     If a = b Or a = c Then Continue For
@@ -1046,7 +1046,7 @@ Public Class Form1
                 writer2.Close()
 
             Next
-            loaderwriter2.Close()
+            mapreader.Close()
             MsgBox("Done", , "Done")
         End If
 
@@ -1059,25 +1059,25 @@ Public Class Form1
         Dim ad As String = vbNewLine
         Dim savefile As New SaveFileDialog
         If Not savefile.ShowDialog = DialogResult.Cancel Then
-            Dim loaderwriter2 As New BinaryReader(New FileStream(open.FileName, FileMode.Open, FileAccess.Read, FileShare.ReadWrite))
+            Dim mapreader As New BinaryReader(New FileStream(open.FileName, FileMode.Open, FileAccess.Read, FileShare.ReadWrite))
             Dim ee, ef, path As String
             ee = Strings.Right(savefile.FileName, Len(savefile.FileName) - InStrRev(savefile.FileName, "\"))
             ef = Replace(savefile.FileName, ee, "")
             ' Collision is exported as vertex lines only, into a single file.
             path = ef + ee + ".obj"
-            Dim datshittywriter As New StreamWriter(path)
+            Dim objwriter As New StreamWriter(path)
             For xx As Long = tstart To tend - 1 Step 16
-                loaderwriter2.BaseStream.Seek(xx + 0, SeekOrigin.Begin)
+                mapreader.BaseStream.Seek(xx + 0, SeekOrigin.Begin)
                 Dim a, b, c As String
-                a = loaderwriter2.ReadSingle
-                loaderwriter2.BaseStream.Seek(xx + 4, SeekOrigin.Begin)
-                b = loaderwriter2.ReadSingle
-                loaderwriter2.BaseStream.Seek(xx + 8, SeekOrigin.Begin)
-                c = loaderwriter2.ReadSingle
-                datshittywriter.WriteLine(aa + a + ac + b + ac + c)
+                a = mapreader.ReadSingle
+                mapreader.BaseStream.Seek(xx + 4, SeekOrigin.Begin)
+                b = mapreader.ReadSingle
+                mapreader.BaseStream.Seek(xx + 8, SeekOrigin.Begin)
+                c = mapreader.ReadSingle
+                objwriter.WriteLine(aa + a + ac + b + ac + c)
             Next
-            datshittywriter.Close()
-            loaderwriter2.Close()
+            objwriter.Close()
+            mapreader.Close()
         End If
     End Sub
 
@@ -1086,27 +1086,27 @@ Public Class Form1
         Dim ab As String = "f "
         Dim ac As String = " "
         Dim ad As String = vbNewLine
-        Dim savefile As New OpenFileDialog
-        If Not savefile.ShowDialog = DialogResult.Cancel Then
-            Dim loaderwriter2 As New BinaryWriter(New FileStream(open.FileName, FileMode.Open, FileAccess.Write, FileShare.ReadWrite))
+        Dim openobj As New OpenFileDialog
+        If Not openobj.ShowDialog = DialogResult.Cancel Then
+            Dim mapwriter As New BinaryWriter(New FileStream(open.FileName, FileMode.Open, FileAccess.Write, FileShare.ReadWrite))
             Dim ee, ef, bigdir, bigdir2 As String
-            ee = Strings.Right(savefile.FileName, Len(savefile.FileName) - InStrRev(savefile.FileName, "\"))
-            ef = Replace(savefile.FileName, ee, "")
+            ee = Strings.Right(openobj.FileName, Len(openobj.FileName) - InStrRev(openobj.FileName, "\"))
+            ef = Replace(openobj.FileName, ee, "")
             ' Dropping the last 5 characters expects the first exported file. For example, picking
             ' map0.obj gives "map", and then map0.obj, map1.obj and so on are read.
-            bigdir = Strings.Left(savefile.FileName, Len(savefile.FileName) - 5)
+            bigdir = Strings.Left(openobj.FileName, Len(openobj.FileName) - 5)
             For ig As Long = 0 To sbspmeshcount - 1
                 Dim ei As String
                 ei = bigdir + ig.ToString + ".obj"
-                Dim thewholething As StreamReader
-                thewholething = New StreamReader(ei)
+                Dim objreader As StreamReader
+                objreader = New StreamReader(ei)
 
                 Dim meshyzzzoff As Long = SBSPVertOff(ig)
                 Dim meshyzzzsizey As Long = SBSPVertSiz(ig)
                 Dim yipee() As Object
                 For xx As Long = meshyzzzoff To meshyzzzoff + meshyzzzsizey - 1 Step 12
 
-                    yipee = Split(thewholething.ReadLine, " ")
+                    yipee = Split(objreader.ReadLine, " ")
                     ' A line that is not a vertex still uses up a vertex slot, so that vertex is
                     ' left unchanged. Files stripped by Obj Fixer line up one line per vertex.
                     If yipee(0) <> "v" Then Continue For
@@ -1115,17 +1115,17 @@ Public Class Form1
                     y = yipee(2)
                     z = yipee(3)
 
-                    loaderwriter2.BaseStream.Seek(xx + 0, SeekOrigin.Begin)
-                    loaderwriter2.Write(x)
-                    loaderwriter2.BaseStream.Seek(xx + 4, SeekOrigin.Begin)
-                    loaderwriter2.Write(y)
-                    loaderwriter2.BaseStream.Seek(xx + 8, SeekOrigin.Begin)
-                    loaderwriter2.Write(z)
+                    mapwriter.BaseStream.Seek(xx + 0, SeekOrigin.Begin)
+                    mapwriter.Write(x)
+                    mapwriter.BaseStream.Seek(xx + 4, SeekOrigin.Begin)
+                    mapwriter.Write(y)
+                    mapwriter.BaseStream.Seek(xx + 8, SeekOrigin.Begin)
+                    mapwriter.Write(z)
                 Next
-                thewholething.Close()
+                objreader.Close()
             Next
-            loaderwriter2.BaseStream.Close()
-            loaderwriter2.Close()
+            mapwriter.BaseStream.Close()
+            mapwriter.Close()
             MsgBox("Done", , "Done")
 
         End If
