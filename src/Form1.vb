@@ -999,11 +999,11 @@ Public Class Form1
                 Dim writer2 As StreamWriter
                 writer2 = New StreamWriter(ei)
 
-                Dim meshyzzzoff As Long = SBSPVertOff(ig)
-                Dim meshyzzzsizey As Long = SBSPVertSiz(ig)
+                Dim blockoff As Long = SBSPVertOff(ig)
+                Dim blocksize As Long = SBSPVertSiz(ig)
 
                 ' Writes one "v x y z" line per 12-byte vertex record.
-                For xx As Long = meshyzzzoff To meshyzzzoff + meshyzzzsizey - 1 Step 12
+                For xx As Long = blockoff To blockoff + blocksize - 1 Step 12
                     mapreader.BaseStream.Seek(xx + 0, SeekOrigin.Begin)
                     Dim a, b, c As String
                     a = mapreader.ReadSingle
@@ -1017,9 +1017,9 @@ Public Class Form1
                 ' A face index above the vertex count, SBSPVertSiz/12, is skipped. For example, a
                 ' size of 1200 bytes allows indices up to 100.
                 Dim maxamount As Long = SBSPVertSiz(ig) / 12
-                meshyzzzoff = SBSPIndiOff(ig)
-                meshyzzzsizey = SBSPIndiSiz(ig)
-                For xx As Long = meshyzzzoff To (meshyzzzoff + meshyzzzsizey) - 1 Step 6
+                blockoff = SBSPIndiOff(ig)
+                blocksize = SBSPIndiSiz(ig)
+                For xx As Long = blockoff To (blockoff + blocksize) - 1 Step 6
                     mapreader.BaseStream.Seek(xx + 0, SeekOrigin.Begin)
                     Dim a, b, c As String
                     ' Triangles are three Int16 indices in 6 bytes. One is added because OBJ
@@ -1101,19 +1101,19 @@ Public Class Form1
                 Dim objreader As StreamReader
                 objreader = New StreamReader(ei)
 
-                Dim meshyzzzoff As Long = SBSPVertOff(ig)
-                Dim meshyzzzsizey As Long = SBSPVertSiz(ig)
-                Dim yipee() As Object
-                For xx As Long = meshyzzzoff To meshyzzzoff + meshyzzzsizey - 1 Step 12
+                Dim blockoff As Long = SBSPVertOff(ig)
+                Dim blocksize As Long = SBSPVertSiz(ig)
+                Dim fields() As Object
+                For xx As Long = blockoff To blockoff + blocksize - 1 Step 12
 
-                    yipee = Split(objreader.ReadLine, " ")
+                    fields = Split(objreader.ReadLine, " ")
                     ' A line that is not a vertex still uses up a vertex slot, so that vertex is
                     ' left unchanged. Files stripped by Obj Fixer line up one line per vertex.
-                    If yipee(0) <> "v" Then Continue For
+                    If fields(0) <> "v" Then Continue For
                     Dim x, y, z As Single
-                    x = yipee(1)
-                    y = yipee(2)
-                    z = yipee(3)
+                    x = fields(1)
+                    y = fields(2)
+                    z = fields(3)
 
                     mapwriter.BaseStream.Seek(xx + 0, SeekOrigin.Begin)
                     mapwriter.Write(x)
