@@ -58,7 +58,7 @@ Public Class Form1
         ' This function returns the 32 bit binary format
         ' Converts a string value like .5 and 12.3 into
         ' the 32 bit binary format.
-        Dim Sign As Long, Mantissa, fText, Exponent, LoopCounter, sDec, FinalNum, Temp, bX1, bX2, bX3, bX4, bX5, bX6, bX7, bX8, bText, bText2
+        Dim Sign As Long, fText, Exponent, LoopCounter, sDec, FinalNum, Temp, bX1, bX2, bX3, bX4, bX5, bX6, bX7, bX8, bText, bText2
         If TheVal < 0 Then
             ' Remove the negative sign
             TheVal = Replace(TheVal, "-", "")
@@ -170,7 +170,7 @@ Public Class Form1
         End If
 
         ' Add 127 to the exponent to get the last 8 bits
-        Dim fByte, FinalByte
+        Dim fByte
         fByte = ConvertToBin(Exponent + 127)
 
         ' The next step is to get the mantissas
@@ -180,7 +180,7 @@ Public Class Form1
         ' The leading 1 is implied in the single format, so it is dropped before the mantissa is
         ' taken.
         If Strings.Left(bin, 1) = "1" Then bin = Strings.Right(bin, Len(bin) - 1)
-        Dim m1, m2, m3, fint
+        Dim m3, fint
         ' Bits past 23 are cut off, not rounded, and short mantissas are padded with zeros on the
         ' right.
         m3 = Strings.Left(bin & "000000000000000000000000", 23)
@@ -310,7 +310,6 @@ Public Class Form1
         Dim dValue As Double
         Dim iPos As Integer
         Dim dBaseVal As Double
-        Dim iDecVal As Double
 
         dBaseVal = 1 'start with units 
         dValue = 0
@@ -383,19 +382,16 @@ Public Class Form1
         Return returny
     End Function
 
-    Private Function loadtagsfast()
+    Private Sub loadtagsfast()
         Dim countstringlast As Long = 0
         Dim stringy As String
 
         Dim stringycount As Double = 0
 
-        Dim stringycounta As String
-        Dim stringycountb As String
 
         Dim tagdatacount As Long = Load4Hex(16)
         Dim tagnametableoff As Long = Load4Hex(708)
 
-        Dim qaoff As Double
         Dim firstnameoff As Object = Load4Hex(16) + 32    ' where the first thing starts at (always the same) "80" == 32
         Dim qaid As Object = Load4Hex(tagdatacount) - firstnameoff
         Dim sporioffset As Object = Load4Hex(20) + tagdatacount
@@ -457,7 +453,7 @@ Public Class Form1
             countstringlast += 1
 
         Next TagBlock
-    End Function
+    End Sub
 #End Region
 
     ''' <summary>
@@ -528,8 +524,7 @@ Public Class Form1
             '
             '' find where the data is  
             '
-            Dim datastart As Long
-            Dim TagData, meta, rawtableoffset, rawcount, seco, spco, tagdataroot As Object
+            Dim TagData, rawtableoffset, seco, spco, tagdataroot As Object
 
             reader.BaseStream.Seek((TagOffset(pos) + 532), SeekOrigin.Begin)
             TagData = reader.ReadInt32() - secmagic  ''change secmagic back to addressoff for all maps
@@ -597,9 +592,6 @@ Public Class Form1
             Next
 
             For o As Long = 0 To sbspmeshcount
-                Dim loadlead29 As Long = SBSPMeshOffs(o)
-                Dim LoadLast As Object = SBSPMeshSize(o)
-                Dim zz As Long = SBSPMeshOffs(o)
 
                 ' A Dim without an initializer inside a loop keeps its value from the previous
                 ' pass, so pop carries over between meshes and has to be zeroed at the bottom of
@@ -653,7 +645,6 @@ Public Class Form1
 
         Dim reader As New BinaryReader(New FileStream(open.FileName, FileMode.Open, FileAccess.Read, FileShare.ReadWrite))
         Dim firstsbspmesh As Long
-        Dim indexlook As Long
 
         ' IndexOf returns the first item with matching text, so two meshes with the same offset
         ' both map to the first one.
@@ -985,7 +976,6 @@ Public Class Form1
         Dim aa As String = "v "
         Dim ab As String = "f "
         Dim ac As String = " "
-        Dim ad As String = vbNewLine
         If Not savefile.ShowDialog = DialogResult.Cancel Then
             Dim mapreader As New BinaryReader(New FileStream(open.FileName, FileMode.Open, FileAccess.Read, FileShare.ReadWrite))
             Dim ee, ef As String
@@ -1054,9 +1044,7 @@ Public Class Form1
 
     Private Sub Button8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button8.Click
         Dim aa As String = "v "
-        Dim ab As String = "f "
         Dim ac As String = " "
-        Dim ad As String = vbNewLine
         Dim savefile As New SaveFileDialog
         If Not savefile.ShowDialog = DialogResult.Cancel Then
             Dim mapreader As New BinaryReader(New FileStream(open.FileName, FileMode.Open, FileAccess.Read, FileShare.ReadWrite))
@@ -1082,16 +1070,10 @@ Public Class Form1
     End Sub
 
     Private Sub Button9_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button9.Click
-        Dim aa As String = "v "
-        Dim ab As String = "f "
-        Dim ac As String = " "
-        Dim ad As String = vbNewLine
         Dim openobj As New OpenFileDialog
         If Not openobj.ShowDialog = DialogResult.Cancel Then
             Dim mapwriter As New BinaryWriter(New FileStream(open.FileName, FileMode.Open, FileAccess.Write, FileShare.ReadWrite))
-            Dim ee, ef, bigdir, bigdir2 As String
-            ee = Strings.Right(openobj.FileName, Len(openobj.FileName) - InStrRev(openobj.FileName, "\"))
-            ef = Replace(openobj.FileName, ee, "")
+            Dim bigdir As String
             ' Dropping the last 5 characters expects the first exported file. For example, picking
             ' map0.obj gives "map", and then map0.obj, map1.obj and so on are read.
             bigdir = Strings.Left(openobj.FileName, Len(openobj.FileName) - 5)
