@@ -15,7 +15,7 @@ Public Class Form1
     Dim TagID(), TagOffset(), TagMetaSize() As Double
     Dim TagTag() As String
     Dim tagnames() As String
-    Dim RealTagOff, endtagoFf As Long
+    Dim RealTagOff, endtagoff As Long
     Dim tagcount, realtagcount As Long
     ''
     Dim bytearray() As Byte
@@ -412,7 +412,7 @@ Public Class Form1
         realtagcount = Load4Hex(tagdatacount + 24)
 
         ''''''' end of this tag
-        endtagoFf = RealTagOff + (realtagcount * 16)
+        endtagoff = RealTagOff + (realtagcount * 16)
 
         ' With realtagcount 0 these become empty arrays and the loop below does not run.
         ReDim TagTag(realtagcount - 1)
@@ -422,7 +422,7 @@ Public Class Form1
         ReDim tagnames(realtagcount - 1)
 
         ' Each index entry is 16 bytes: +0 tag class, +4 ID, +8 pointer, +12 meta size.
-        For TagBlock As Long = RealTagOff To endtagoFf - 1 Step 16
+        For TagBlock As Long = RealTagOff To endtagoff - 1 Step 16
 
             stringy = "dont skip the fucking do until"
             ' The four bytes are read little-endian, so the characters come out reversed relative
@@ -594,30 +594,30 @@ Public Class Form1
             For o As Long = 0 To sbspmeshcount
 
                 ' A Dim without an initializer inside a loop keeps its value from the previous
-                ' pass, so pop carries over between meshes and has to be zeroed at the bottom of
+                ' pass, so markers carries over between meshes and has to be zeroed at the bottom of
                 ' the loop.
-                Dim pop As Long
+                Dim markers As Long
                 ' Stepping in 4s and stopping 5 bytes short of the block end keeps every four-byte
                 ' read inside the mesh block.
                 For xx As Long = SBSPMeshOffs(o) To (SBSPMeshOffs(o) + SBSPMeshSize(o)) - 5 Step 4
-                    Dim ppp As Double = Load4Hex(xx)
+                    Dim word As Double = Load4Hex(xx)
                     ' Marker value counted per mesh. Indices run from just after the 3rd marker up
                     ' to the 4th, and vertices from just after the 7th up to the 8th. If there are
                     ' fewer markers, the offsets and sizes stay 0.
-                    If ppp = 1920168547 Then
-                        pop = pop + 1
-                        If pop = 3 Then
+                    If word = 1920168547 Then
+                        markers = markers + 1
+                        If markers = 3 Then
                             SBSPIndiOff(o) = xx + 4
-                        ElseIf pop = 4 Then
+                        ElseIf markers = 4 Then
                             SBSPIndiSiz(o) = xx - SBSPIndiOff(o)
-                        ElseIf pop = 7 Then
+                        ElseIf markers = 7 Then
                             SBSPVertOff(o) = xx + 4
-                        ElseIf pop = 8 Then
+                        ElseIf markers = 8 Then
                             SBSPVertSiz(o) = xx - SBSPVertOff(o)
                         End If
                     End If
                 Next
-                pop = 0
+                markers = 0
             Next
             loady()
             reader.BaseStream.Close()
