@@ -388,7 +388,6 @@ Public Class Form1
 
         Dim stringycount As Double = 0
 
-
         Dim tagdatacount As Long = Load4Hex(16)
         Dim tagnametableoff As Long = Load4Hex(708)
 
@@ -592,7 +591,6 @@ Public Class Form1
             Next
 
             For o As Long = 0 To sbspmeshcount
-
                 ' A Dim without an initializer inside a loop keeps its value from the previous
                 ' pass, so markers carries over between meshes and has to be zeroed at the bottom of
                 ' the loop.
